@@ -16,6 +16,16 @@ Namespace My
             End Get
         End Property
 
+        ''' <summary>
+        ''' Mono saves a setting that still holds its default as an empty value, which a String
+        ''' setting reads back as "". Assigning each value before the save writes it as it is.
+        ''' </summary>
+        Private Sub MySettings_SettingsSaving(sender As Object, e As Global.System.ComponentModel.CancelEventArgs) Handles MyBase.SettingsSaving
+            For Each value As Global.System.Configuration.SettingsPropertyValue In PropertyValues
+                value.PropertyValue = value.PropertyValue
+            Next
+        End Sub
+
         <Global.System.Configuration.UserScopedSettingAttribute(),
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>
         Public Property location() As Global.System.Drawing.Point
