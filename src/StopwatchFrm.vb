@@ -24,6 +24,7 @@ Public Class StopwatchFrm
         swLast = My.Settings.lastSW
         TLP2.Visible = False
         TLP3.Visible = False
+        resetCountDown()
         setView()
         If Not Main.hsh.ContainsKey("Stopwatch") Then
             Main.hsh.Add("Stopwatch", "Open")
@@ -260,7 +261,7 @@ Public Class StopwatchFrm
     ''' <summary>
     ''' Toggles the settings rows; the slider row follows the same countdown-only rule.
     ''' </summary>
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click, ShowSettings.Click
         If TLP2.Visible = False Then
             TLP2.Visible = True
             If CB1.Checked = True Then
