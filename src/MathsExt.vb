@@ -148,6 +148,7 @@ Module MathsExt
             Dim C As Double = f / 16 * cosSqAlpha * (4 + f * (4 - 3 * cosSqAlpha))
             lambdaP = lambda
             lambda = L + (1 - C) * f * sinAlpha * (sigma + C * sinSigma * (cos2SigmaM + C * cosSigma * (-1 + 2 * cos2SigmaM * cos2SigmaM)))
+            iterLimit -= 1
         Loop
 
         If iterLimit = 0 Then
@@ -221,6 +222,7 @@ Module MathsExt
             Dim C As Double = f / 16 * cosSqAlpha * (4 + f * (4 - 3 * cosSqAlpha))
             lambdaP = lambda
             lambda = L + (1 - C) * f * sinAlpha * (sigma + C * sinSigma * (cos2SigmaM + C * cosSigma * (-1 + 2 * cos2SigmaM * cos2SigmaM)))
+            iterLimit -= 1
         Loop
 
         If iterLimit = 0 Then
