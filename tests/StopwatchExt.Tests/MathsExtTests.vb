@@ -41,11 +41,12 @@ Public Class MathsExtTests
 
     <Fact>
     Public Sub NearlyAntipodalPointsGiveTheFailureValue()
-        Dim vincenty = Task.Run(Function() MathsExt.distVincenty(0, 0, 0.5, 179.7))
-        Dim vincenty2 = Task.Run(Function() MathsExt.distVincenty2(0, 0, 0.5, 179.7))
-        Assert.True(Task.WaitAll({vincenty, vincenty2}, 5000))
-        Assert.Equal(1, vincenty.Result)
-        Assert.Equal(1, vincenty2.Result)
+        ' On a thread of its own, so that a loop that never ends fails the test instead of hanging it.
+        Dim results() As Double = Nothing
+        Dim worker As New Threading.Thread(Sub() results = {MathsExt.distVincenty(0, 0, 0.5, 179.7), MathsExt.distVincenty2(0, 0, 0.5, 179.7)}) With {.IsBackground = True}
+        worker.Start()
+        Assert.True(worker.Join(5000))
+        Assert.Equal({1.0, 1.0}, results)
     End Sub
 
     <Fact>
