@@ -124,7 +124,7 @@ Module MathsExt
         lambdaP = 2 * Math.PI
         iterLimit = 10
         ' lambdaP starts at 2pi so the first pass always runs. The loop ends when lambda changes
-        ' by no more than 1e-12 radians between passes.
+        ' by no more than 1e-12 radians between passes, or after iterLimit passes.
         Do While (Math.Abs(lambda - lambdaP) > 10 ^ -12 AndAlso iterLimit > 0)
 
             sinLambda = Math.Sin(lambda)
