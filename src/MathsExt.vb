@@ -141,8 +141,8 @@ Module MathsExt
             Dim sinAlpha As Double = cosU1 * cosU2 * sinLambda / sinSigma
             cosSqAlpha = 1 - sinAlpha * sinAlpha
             cos2SigmaM = cosSigma - 2 * sinU1 * sinU2 / cosSqAlpha
-            If -(IsNumeric(cos2SigmaM)) * cos2SigmaM = 0 Then
-                cosSqAlpha = 0
+            If Double.IsNaN(cos2SigmaM) Then
+                cos2SigmaM = 0 ' equatorial line: cosSqAlpha = 0
             End If
 
             Dim C As Double = f / 16 * cosSqAlpha * (4 + f * (4 - 3 * cosSqAlpha))
@@ -215,8 +215,8 @@ Module MathsExt
             Dim sinAlpha As Double = cosU1 * cosU2 * sinLambda / sinSigma
             cosSqAlpha = 1 - sinAlpha * sinAlpha
             cos2SigmaM = cosSigma - 2 * sinU1 * sinU2 / cosSqAlpha
-            If -(IsNumeric(cos2SigmaM)) * cos2SigmaM = 0 Then
-                cosSqAlpha = 0
+            If Double.IsNaN(cos2SigmaM) Then
+                cos2SigmaM = 0 ' equatorial line: cosSqAlpha = 0
             End If
 
             Dim C As Double = f / 16 * cosSqAlpha * (4 + f * (4 - 3 * cosSqAlpha))

@@ -122,7 +122,7 @@ Public Class StopwatchFrm
             Me.Text = "Stopwatch " + version.Substring(0, version.Length - 2)
             CB1.BackgroundImage = My.Resources.stopwatch_icon
 
-            Dim time As TimeSpan = StopWatchClock.Elapsed + swLast
+            Dim time As TimeSpan = StopWatchClock.Elapsed
             If CB1.Checked = False Then
                 ' TotalHours keeps hours past 24 from wrapping, while Minutes and Seconds are the
                 ' parts within the hour, e.g. 25:03:07 shows "25", "03", "07".

@@ -37,6 +37,9 @@ Public Class MathsExtTests
         Assert.Equal(0, MathsExt.distHalversine(51, -1, 51, -1))
         Assert.Equal(0, MathsExt.distVincenty(51, -1, 51, -1))
         Assert.Equal(0, MathsExt.distVincenty2(51, -1, 51, -1))
+        ' Along the equator the distance is the equatorial radius times the longitude difference.
+        Assert.Equal(1113194.908, MathsExt.distVincenty(0, 0, 0, 10))
+        Assert.Equal(1113194.908, MathsExt.distVincenty2(0, 0, 0, 10))
     End Sub
 
     <Fact>

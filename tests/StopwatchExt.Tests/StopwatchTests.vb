@@ -41,6 +41,8 @@ Public Class StopwatchTests
 
     <Fact>
     Public Sub OpensAsStopwatch()
+        ' The last run's time is saved, but Start counts from zero, so the display starts there too.
+        Settings.lastSW = TimeSpan.FromSeconds(3)
         Using frm = Open()
             Assert.Equal("Stopwatch 1.0.0", frm.Text)
             Assert.Equal("00:00:00", Display(frm))
@@ -66,9 +68,16 @@ Public Class StopwatchTests
 
     <Fact>
     Public Sub HoursPastADayDoNotWrap()
-        Settings.lastSW = New TimeSpan(25, 3, 7)
+        Settings.Hrs = "25"
+        Settings.Mins = "3"
+        Settings.Secs = "7"
         Using frm = Open()
-            Assert.Equal("25:03:07", Display(frm))
+            frm.Button1.PerformClick()
+            frm.CB1.Checked = True
+            frm.StartBtn.PerformClick()
+            Thread.Sleep(1100)
+            Tick(frm.CD)
+            Assert.Equal("25:03:05", Display(frm))
         End Using
     End Sub
 
