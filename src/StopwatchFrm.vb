@@ -79,7 +79,7 @@ Public Class StopwatchFrm
             swLast = StopWatchClock.Elapsed
         End If
     End Sub
-    Private Sub Button4_Click(sender As System.Object, e As System.EventArgs) Handles ResetBtn.Click
+    Private Sub ResetBtn_Click(sender As System.Object, e As System.EventArgs) Handles ResetBtn.Click
         hh.BackColor = SystemColors.Control
         colon1.BackColor = SystemColors.Control
         mm.BackColor = SystemColors.Control
@@ -177,7 +177,7 @@ Public Class StopwatchFrm
         My.Settings.Save()
     End Sub
 
-    Private Sub Timer2_Tick(sender As System.Object, e As System.EventArgs) Handles Alarm.Tick
+    Private Sub Alarm_Tick(sender As System.Object, e As System.EventArgs) Handles Alarm.Tick
         My.Computer.Audio.Play(My.Resources.alarm, AudioPlayMode.Background)
         alarmCount += 1
         If alarmCount = 5 Then Alarm.Stop()
@@ -254,7 +254,7 @@ Public Class StopwatchFrm
             Alarm.Start()
         End If
     End Sub
-    Private Sub CheckBox1_CheckedChanged_1(sender As System.Object, e As System.EventArgs) Handles CB1.CheckedChanged
+    Private Sub CB1_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CB1.CheckedChanged
         setView()
     End Sub
 
