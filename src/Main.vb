@@ -25,7 +25,6 @@ Namespace Global.oziTarget
         Public LastLat, LastLon As Double
         Public _Track, _Bearing, _Dist, _turnVal As Double
         Public _Turn As String = ""
-        Public _Wpt As String = ""
         ''' <summary>The map track that navTransit draws on.</summary>
         Public T07 As Integer = 7
 

@@ -375,8 +375,8 @@ Module MathsExt
     Public Sub Calibration2()
         'Calibrates the map, covers grids too.
 
-        Dim Lat1 As Double = CDbl(_Lat)
-        Dim Lon1 As Double = CDbl(_Lon)
+        Dim Lat1 As Double = _Lat
+        Dim Lon1 As Double = _Lon
         Dim E1, N1, E2, N2, llLat, llLon As Double
         Dim zone As String = ""
         Dim NS As String
@@ -564,10 +564,9 @@ Module MathsExt
 
         lat1 = _Lat
         lon1 = _Lon
-        Dim windStr As String = CStr(Wind)
         Dim latD As Double = lineLength * _latScale
         Dim lonD As Double = lineLength * _lonScale
-        tmpWind = CDbl(windStr)
+        tmpWind = CDbl(CStr(Wind))
         Dim WindRad As Double = tmpWind * 0.01745329252
         recip = calcRecip(tmpWind)
         Dim recipRad As Double = recip * 0.01745329252
@@ -683,8 +682,6 @@ Module MathsExt
 
         Dim cLat, cLon, arc, latAdj, lonAdj As Double
         Dim ctr1 As Integer
-        Dim act As Integer
-        act = CInt(iters)
         latAdj = dist * _latScale
         lonAdj = dist * _lonScale
 
@@ -705,8 +702,6 @@ Module MathsExt
 
         Dim cLat, cLon, arc, latAdj, lonAdj As Double
         Dim ctr1 As Integer
-        Dim act As Integer
-        act = CInt(iters)
         latAdj = dist * _latScale
         lonAdj = dist * _lonScale
 
@@ -860,7 +855,6 @@ Module MathsExt
             mapDat = _Track
             NewBearing = _Bearing
             NewDist = _Dist
-            Dim tRef As String = _Wpt
             Dim Easting, Northing, gridEast, gridNorth, grpE, grpN, Rath, dif1, dif2 As Double
             Dim UTMzone As String = ""
             LatLonStr = ""
@@ -930,9 +924,7 @@ Module MathsExt
 
         Dim cLat, cLon, arc, latAdj, lonAdj As Double
         Dim ctr1 As Integer
-        Dim act As Integer
         Dim radius As Integer = 4
-        act = radius
 
         latAdj = 0.1 * _latScale
         lonAdj = 0.1 * _lonScale
